@@ -272,7 +272,7 @@ Module UpdateXML
             End If
         End If
         If country = "" Then Return (False, NoCountryErrorMsg)
-        If Not Regex.IsMatch(country, "[A-Z]{3}") Then Return (False, "Invalid Transmitter Country code. It must be 3 characters long.")
+        If Not Regex.IsMatch(country, "^[A-Z]{3}$") Then Return (False, "Invalid Transmitter Country code. It must be 3 characters long.")
 
         ' The element order here is the order written to the file. CNTC keeps the old children, or
         ' is left empty when there was no CNTC.
