@@ -40,7 +40,8 @@ Public Class UpdateXMLTests
         Dim text = File.ReadAllText(Path.Combine(folder, "in_UPDATED.xml"))
         Assert.Contains("encoding=""UTF-8""", text.Substring(0, text.IndexOf("?>")))
         Assert.Contains("<l1_nm>O&apos;Brien Filing</l1_nm>", text)
-        Dim t619 = XDocument.Parse(text).Root.Element("T619")
+        Dim output = XDocument.Parse(text)
+        Dim t619 = output.Root.Element("T619")
         Assert.Equal("046454286RP0001", t619.Element("TransmitterAccountNumber").Element("bn15").Value)
         Assert.Null(t619.Element("TransmitterRepID"))
         Assert.Equal("O'Brien Filing", t619.Element("TransmitterName").Element("l1_nm").Value)
@@ -48,7 +49,7 @@ Public Class UpdateXMLTests
         Assert.Equal("Ann Lee", t619.Element("CNTC").Element("cntc_nm").Value)
         Assert.Null(t619.Element("TRNMTR_NM"))
 
-        Dim slips = XDocument.Parse(text).Descendants("T5Slip").ToList
+        Dim slips = output.Descendants("T5Slip").ToList
         Assert.Equal({"000000000", "000000000RZ0000", "T00000000"}, {slips(0).Element("sin").Value, slips(0).Element("slp_rcpnt_bn").Value, slips(0).Element("rcpnt_tr_acct_nbr").Value})
         Assert.Equal({"046454286", "000000000RP0000"}, {slips(1).Element("sin").Value, slips(1).Element("slp_rcpnt_bn").Value})
     End Sub
