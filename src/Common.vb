@@ -5,7 +5,7 @@ Module Common
         Dim i As Integer
         Dim ck As Integer
 
-        If IsNumeric(mySin) And Len(mySin) = 9 Then
+        If Len(StrDigits(mySin)) = 9 And Len(mySin) = 9 Then
             For i = 2 To 8 Step 2
                 ' Even positions are doubled; Str adds a leading space, which Val reads as 0, and
                 ' a two-digit product such as 14 adds 1 and 4 separately.

@@ -266,7 +266,7 @@ Module UpdateXML
         ' The country is inferred only from an exact, case-sensitive match of prov_cd against the
         ' province and territory codes. For example, "ON" gives "CAN".
         If country = "" Then
-            Dim prov_cd As String = T619.Element("TRNMTR_ADDR").Element("prov_cd")?.Value
+            Dim prov_cd As String = T619.Element("TRNMTR_ADDR")?.Element("prov_cd")?.Value
             If Not String.IsNullOrEmpty(prov_cd) AndAlso canadianProvinces.Contains(prov_cd) Then
                 country = "CAN"
             End If
@@ -349,7 +349,7 @@ Module UpdateXML
         For Each elementRaw In needsEscaping
             ' For example, <nm>A'B</nm> becomes <nm>A&apos;B</nm>. Every occurrence of that exact
             ' string in the file is replaced.
-            Dim escapedText As String = elementRaw.Replace("'", "&apos;").Replace("""", "&quot;")
+            Dim escapedText As String = Regex.Replace(elementRaw, ">[^<]*<", Function(m) m.Value.Replace("'", "&apos;").Replace("""", "&quot;"))
             rawXml = rawXml.Replace(elementRaw, escapedText)
         Next
 

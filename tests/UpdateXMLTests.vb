@@ -99,6 +99,7 @@ Public Class UpdateXMLTests
     Public Sub Validators_AcceptOnlyWellFormedNumbers()
         Assert.True(IsValidSIN("046454286"))
         Assert.False(IsValidSIN("046454287"))
+        Assert.False(IsValidSIN("04645428 "))
         Assert.True(IsValidBN15("046454286RC0001"))
         Assert.False(IsValidBN15("046454286XX0001"))
         Assert.True(IsValidNR("ABC123456"))
