@@ -61,16 +61,15 @@ Public Class UpdateXMLForm
             ' the loop as well.
             Do
                 ret = ModifyXmlFile(originalFilePath, newFilePath, txtTransmitterAcct.Text, txtTransmitterRepID.Text, countryCode)
-                If ret.success = True Then
+                If ret.success Then
 
                     MessageBox.Show(Me, $"XML file updated successfully and saved as: {newFilePath}", "Success", MessageBoxButtons.OK)
                     Exit Do
 
                 Else
 
-                    ' The prompt depends on this exact message text from ModifyXmlFile. If that
-                    ' text changes, a missing country code is reported as an ordinary failure.
-                    If ret.message = "Country code must be provided" Then
+                    ' ModifyXmlFile returns NoCountryErrorMsg when the country code is missing.
+                    If ret.message = NoCountryErrorMsg Then
                         countryCode = InputBox("Transmitter Country is required.  Please enter the 3-character country code (e.g. CAN, USA)")
 
                         ' InputBox returns an empty string on Cancel, so cancelling and submitting
