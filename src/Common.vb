@@ -15,14 +15,14 @@ Module Common
                 t = t & Mid(mySin, i, 1)
             Next
             For i = 1 To Len(t)
-                ck = ck + CInt(Val(Mid(t, i, 1)))
+                ck = ck + Val(Mid(t, i, 1))
             Next
             If ck / 10 = Int(ck / 10) Then
                 ck = 0
             Else
                 ' Distance up to the next multiple of ten, e.g. a sum of 23 gives 20 + 10 - 23 =
                 ' 7.
-                ck = CInt(Int(ck / 10)) * 10 + 10 - ck
+                ck = Int(ck / 10) * 10 + 10 - ck
             End If
             IsValidSIN = (ck = CInt(Mid(mySin, 9, 1)))
         Else
