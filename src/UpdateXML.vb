@@ -255,10 +255,8 @@ Module UpdateXML
         ' With no Rep ID, transmitterRepIDXElement stays Nothing, so the embedded expression below
         ' adds no TransmitterRepID element.
         Dim transmitterRepIDXElement As XElement = Nothing
-        Dim RepIDXElement As XElement = Nothing
         If Common.IsValidRepID(transmitterRepID) Then
-            RepIDXElement = <RepID><%= transmitterRepID %></RepID>
-            transmitterRepIDXElement = <TransmitterRepID><%= RepIDXElement %></TransmitterRepID>
+            transmitterRepIDXElement = <TransmitterRepID><RepID><%= transmitterRepID %></RepID></TransmitterRepID>
         ElseIf transmitterRepID <> "" Then
             Return (False, "Invalid Transmitter Rep ID format. It must be 7 characters long.")
         End If
